@@ -316,7 +316,7 @@ processit:
     Private Sub LaunchGetXML()
         Dim myProgramToLaunch As String
 
-        myProgramToLaunch = Application.StartupPath & "\DKGetxml.exe"
+        myProgramToLaunch = System.IO.Path.Combine(Application.StartupPath, "DKGetXML.exe")
 
         Dim myProcess As Process = Process.Start(myProgramToLaunch)
         ' This blocks the UI thread until the helper exits, so ProxyRSSFeed.xml is complete before

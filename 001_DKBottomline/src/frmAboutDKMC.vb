@@ -1,0 +1,8 @@
+Public Class frmAboutDKMC
+
+    Private Sub frmAboutDKMC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.Text = "About " & My.Application.Info.Title
+        lblProductName.Text = My.Application.Info.ProductName
+        lblVersion.Text = "Version " & My.Application.Info.Version.ToString
+    End Sub
+End Class
