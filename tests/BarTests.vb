@@ -186,6 +186,8 @@ Public Class BarTests
 
         Assert.Contains("ABM_REMOVE", ShellCalls(Sub() bar.HideToolStripMenuItem.PerformClick()))
         Assert.False(bar.Visible)
+        ' Hide while hidden leaves the bar unregistered.
+        Assert.DoesNotContain("ABM_NEW", ShellCalls(Sub() bar.HideToolStripMenuItem.PerformClick()))
 
         Assert.Matches("ABM_NEW(.*\n)*.*ABM_SETPOS", ShellCalls(Sub() bar.ShowToolStripMenuItem.PerformClick()))
         Assert.True(bar.Visible)

@@ -58,7 +58,7 @@ Public Class Form1
         abd.cbSize = Marshal.SizeOf(abd)
         abd.hWnd = Handle
         ' This toggles. A call while registered removes the bar, and the next call registers it
-        ' again and positions it. Hide, Show and the monitor menu each flip this state.
+        ' again and positions it. Show, the monitor menu and Hide while registered each flip this state.
         If Not fBarRegistered Then
             ' The same string always returns the same message ID, and WndProc matches incoming
             ' messages against it to get the shell's appbar notifications.
@@ -579,7 +579,7 @@ processit:
         ' is under 20.
         Me.ClientSize = New Size(960, 0)
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.RegisterBar()
+        If fBarRegistered Then Me.RegisterBar()
 
     End Sub
 
@@ -700,7 +700,7 @@ processit:
                     monitor.WorkingArea.Height - Me.Height)
                 Dim configXYAs2 As Screen() = Screen.AllScreens
                 Dim configXYAs2M As Form1 = Me
-                configXYAs2M.Width = configXYAs2(1).WorkingArea.Width
+                configXYAs2M.Width = monitor.WorkingArea.Width
             End If
         Next
         RegisterBar()

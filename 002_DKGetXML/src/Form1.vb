@@ -54,8 +54,8 @@ Public Class Form1
         ' returns.
         System.Threading.Thread.Sleep(1000)
 
-        ' From here every error is skipped, so a failed save only shows up as a missing or non-XML
-        ' file at the next Timer1 tick.
+        ' From here every error is skipped, so a failed save only shows up as a missing file, or one
+        ' with no RSS feed, at the next Timer1 tick.
         On Error Resume Next
 
         WebBrowser1.ExecWB(OLECMDID.OLECMDID_SAVEAS, OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, myfilenamePath, vaPath)
@@ -63,8 +63,9 @@ Public Class Form1
         Debug.Write("myTries: " & myTries & vbNewLine)
 
         ' Every call counts as a try, even when ExecWB failed silently, and the toolbar button
-        ' counts too. The third call writes the placeholder feed and ends the process.
-        If myTries >= 3 Then
+        ' counts too. From the third call, a save that left no feed in the file is replaced by the
+        ' placeholder feed and the process ends.
+        If myTries >= 3 AndAlso Not (System.IO.File.Exists(myfilenamePath) AndAlso System.IO.File.ReadAllText(myfilenamePath) Like "*<rss*") Then
 
             Dim myfile As System.IO.FileInfo = New System.IO.FileInfo(myfilenamePath)
 
@@ -95,10 +96,10 @@ Public Class Form1
             fileStr.WriteLine("<dc:creator>TelreRel</dc:creator>")
             fileStr.WriteLine("" & vbNewLine)
             fileStr.WriteLine(" <item>")
-            fileStr.WriteLine("    <title>RSS Feed - Initialization Failed for: " & LastRSSFeed & "    Please try another Feed.</title>")
+            fileStr.WriteLine("    <title>RSS Feed - Initialization Failed for: " & System.Security.SecurityElement.Escape(LastRSSFeed) & "    Please try another Feed.</title>")
             fileStr.WriteLine("    <description><![CDATA[ Invalid address.]]></description>")
-            fileStr.WriteLine("    <link>" & LastRSSFeed & "</link>")
-            fileStr.WriteLine("        <pubDate>" & myDOW & ", " & Now & ", EDT</pubDate>")
+            fileStr.WriteLine("    <link>" & System.Security.SecurityElement.Escape(LastRSSFeed) & "</link>")
+            fileStr.WriteLine("        <pubDate>" & Now.ToUniversalTime.ToString("r") & "</pubDate>")
             fileStr.WriteLine("        <dc:creator>TelreRel</dc:creator>")
             fileStr.WriteLine("        <guid isPermaLink=""false"">tag:www.TelreRel.example</guid>")
             fileStr.WriteLine(" </item>")
@@ -112,7 +113,7 @@ Public Class Form1
         End If
 
         ' Timer1 checks the file 3000 ms later and calls this method again if the file holds no
-        ' XML.
+        ' RSS feed.
         Timer1.Enabled = True
 
 
@@ -144,7 +145,7 @@ Public Class Form1
         Dim myfilename As String
         myfilename = Application.StartupPath + "\ProxyRSSFeed.xml".Trim
         ' An old saved feed is deleted so Timer1_Tick cannot take it for a fresh save. When none
-        ' exists, a one-line file with no "xml" in it is created, which the tick check also
+        ' exists, a one-line file with no "<rss" in it is created, which the tick check also
         ' rejects.
         If My.Computer.FileSystem.FileExists(myfilename) Then
             My.Computer.FileSystem.DeleteFile(myfilename)
@@ -191,7 +192,7 @@ ErrorHandle:
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
-        'Purpose: Check ProxyRSSFeed.xml; exit once it holds XML, otherwise try the save again.
+        'Purpose: Check ProxyRSSFeed.xml; exit once it holds an RSS feed, otherwise try the save again.
         Try
             Dim myFile As String = Application.StartupPath & "\ProxyRSSFeed.xml"
             Dim myCurrData As String = Nothing
@@ -201,9 +202,9 @@ ErrorHandle:
 
                 Do While sr.Peek <> -1
                     myCurrData = myCurrData & sr.ReadLine()
-                    ' The pattern is tested on all text read so far, so "xml" anywhere in the file
-                    ' ends the process at once through End, before the reader is closed.
-                    If myCurrData Like "*xml*" Then
+                    ' The pattern is tested on all text read so far, so an "<rss" element anywhere in
+                    ' the file ends the process at once through End, before the reader is closed.
+                    If myCurrData Like "*<rss*" Then
                         End
                     End If
                 Loop
@@ -258,11 +259,10 @@ ErrorHandle:
             fileStr.WriteLine("<dc:creator>TelreRel</dc:creator>")
             fileStr.WriteLine("" & vbNewLine)
             fileStr.WriteLine(" <item>")
-            fileStr.WriteLine("    <title>RSS Feed - Initialization Failed for: " & LastRSSFeed & "    Please try another Feed.</title>")
+            fileStr.WriteLine("    <title>RSS Feed - Initialization Failed for: " & System.Security.SecurityElement.Escape(LastRSSFeed) & "    Please try another Feed.</title>")
             fileStr.WriteLine("    <description><![CDATA[ Invalid address.]]></description>")
-            fileStr.WriteLine("    <link>" & LastRSSFeed & "</link>")
-            ' Unlike the placeholder in SaveNoPrompt, this pubDate has no weekday name.
-            fileStr.WriteLine("        <pubDate>" & Now & ", EDT</pubDate>")
+            fileStr.WriteLine("    <link>" & System.Security.SecurityElement.Escape(LastRSSFeed) & "</link>")
+            fileStr.WriteLine("        <pubDate>" & Now.ToUniversalTime.ToString("r") & "</pubDate>")
             fileStr.WriteLine("        <dc:creator>TelreRel</dc:creator>")
             fileStr.WriteLine("        <guid isPermaLink=""false"">tag:www.TelreRel.example</guid>")
             fileStr.WriteLine(" </item>")
