@@ -58,7 +58,8 @@ Public Class Form1
         abd.cbSize = Marshal.SizeOf(abd)
         abd.hWnd = Handle
         ' This toggles. A call while registered removes the bar, and the next call registers it
-        ' again and positions it. Show, the monitor menu and Hide while registered each flip this state.
+        ' again and positions it. Show, the monitor menu and Hide while registered each flip this
+        ' state.
         If Not fBarRegistered Then
             ' The same string always returns the same message ID, and WndProc matches incoming
             ' messages against it to get the shell's appbar notifications.
