@@ -699,9 +699,7 @@ processit:
                     (monitor.WorkingArea.Left, _
                     monitor.WorkingArea.Top + _
                     monitor.WorkingArea.Height - Me.Height)
-                Dim configXYAs2 As Screen() = Screen.AllScreens
-                Dim configXYAs2M As Form1 = Me
-                configXYAs2M.Width = monitor.WorkingArea.Width
+                Me.Width = monitor.WorkingArea.Width
             End If
         Next
         RegisterBar()
