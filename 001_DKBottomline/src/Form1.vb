@@ -66,7 +66,7 @@ Public Class Form1
             uCallBack = RegisterWindowMessage("AppBarMessage")
             abd.uCallbackMessage = uCallBack
 
-            Dim ret As Integer = SHAppBarMessage(ABMsg.ABM_NEW, abd)
+            SHAppBarMessage(ABMsg.ABM_NEW, abd)
 
             fBarRegistered = True
 
@@ -329,7 +329,6 @@ processit:
     ' Parse RSS Feed.
     Public Sub GetRSSFeed()
         On Error GoTo processit
-        Dim myLabelTextAndLinks As String = Nothing
         Dim myTitles As String = Nothing
         Dim myLinks As String = Nothing
         myTitles = String.Empty
@@ -344,23 +343,18 @@ processit:
 ' An error numbered 5 runs ProxyFeed and jumps back here to parse whatever xmlDoc then holds.
 Rerun:
         instanceIDNdList = xmlDoc.SelectNodes("/rss/channel/item/title")   'Find ID Node In Xml
-        Dim iNodeListCount As Integer = -1
         Dim sNode As XmlNode
         For Each sNode In instanceIDNdList
             ' Each title is followed by "*" so that Split can cut them apart. A "*" inside a title
             ' splits it into extra labels and shifts every later link by one.
             myTitles = myTitles & sNode.InnerText & "  *  "
-            iNodeListCount = iNodeListCount + 1
 
         Next sNode
 
         instanceLinkNdList = xmlDoc.SelectNodes("/rss/channel/item/link")
-        Dim instanceName As String = Nothing
-        Dim iNodeLinksCount As Integer = -1
         Dim sLinkNode As XmlNode
         For Each sLinkNode In instanceLinkNdList
             myLinks = myLinks & sLinkNode.InnerText & "*"
-            iNodeLinksCount = iNodeLinksCount + 1
         Next sLinkNode
 
         ' If there are no link nodes, no labels are built, even when titles exist.
@@ -369,7 +363,6 @@ Rerun:
             lblBottomline.Text = "No RSS data found for: " & LastRSSFeed & "    Try another RSS Feed."
             Exit Sub
         End If
-        Dim iArrayCount As Integer = 0
         Dim arrNewLabels As Array = Nothing
         ' Titles "A" and "B" give "A  *  B  *  ", which splits into {"A  ", "  B  ", "  "}. UBound
         ' is 2, so two labels are made and the trailing piece is skipped.
@@ -411,7 +404,6 @@ Rerun:
             Me.Panel2.Width = myLeft
 
         Loop
-        Dim myLinkCnt As Integer = 0
         Dim arrlinks As Array
         arrlinks = Split(myLinks, "*", , CompareMethod.Text)
         Dim i As Integer = 0
@@ -547,24 +539,15 @@ processit:
 
     Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         Dim intMouseDowns As Short
-        Dim retval As Integer
-        ' Left is &H100000 (1048576), so left alone gives 1, right alone gives 2, and left plus
-        ' right gives 3.
-        intMouseDowns = CShort(e.Button \ 1048576)    'Which mouse buttons are pressed
-        Dim intShiftCtlAltDown As Short    ' Which Shift, Ctrl, or Alt buttons are pressed
-        ' Shift gives 1, Ctrl gives 2 and Alt gives 4, summed when held together.
-        intShiftCtlAltDown = CShort(ModifierKeys \ 65536)
-
-
-        Dim myX As Single = e.X
-        Dim myY As Single = e.Y
+        ' Left alone gives 1, right alone gives 2, and left plus right gives 3.
+        intMouseDowns = CShort(e.Button \ MouseButtons.Left)    'Which mouse buttons are pressed
 
 
         If intMouseDowns = 1 Then
             ' Releasing capture and posting a caption click makes Windows run a title-bar drag, so
             ' the bar can be moved even though it has no caption.
             ReleaseCapture()
-            retval = SendMessage(Me.Handle.ToInt32(), WM_NCLBUTTONDOWN, HTCAPTION, 0)
+            SendMessage(Me.Handle.ToInt32(), WM_NCLBUTTONDOWN, HTCAPTION, 0)
         End If
     End Sub
 
