@@ -43,13 +43,10 @@ Public Class Form1
     Private Sub SaveNoPrompt()
 
         Dim myfilenamePath As String
-        Dim _NoPrompt As Object = 0
-        Dim _NoError As Object = ""
 
-        Dim vaPath As Object = _NoError
-        vaPath = WebBrowser1.Document
+        Dim vaPath As Object = WebBrowser1.Document
 
-        myfilenamePath = Application.StartupPath + "\ProxyRSSFeed.xml".Trim
+        myfilenamePath = Application.StartupPath + "\ProxyRSSFeed.xml"
         ' Sleep blocks the UI thread for a second, so timer ticks and browser events wait until it
         ' returns.
         System.Threading.Thread.Sleep(1000)
@@ -71,18 +68,6 @@ Public Class Form1
 
             Dim fileStr As System.IO.StreamWriter
             fileStr = myfile.CreateText
-            Dim myDate As New DateTime(Today.ToShortDateString)
-            Dim myDOW As String = Nothing
-            ' With vbSunday as the first day, Weekday returns 1 for Sunday through 7 for Saturday.
-            If Weekday(Today.ToShortDateString, vbSunday) = 1 Then myDOW = "Sunday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 2 Then myDOW = "Monday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 3 Then myDOW = "Tuesday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 4 Then myDOW = "Wednesday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 5 Then myDOW = "Thursday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 6 Then myDOW = "Friday"
-            If Weekday(Today.ToShortDateString, vbSunday) = 7 Then myDOW = "Saturday"
-            Debug.Write(Weekday(Today.ToShortDateString, vbSunday))
-            Debug.Write("myDOW: " & myDOW)
             fileStr.WriteLine("<?xml version=""1.0"" encoding=""utf-8"" ?>")
             fileStr.WriteLine("<rss version=""2.0"" xmlns:dc=""http://purl.org/dc/elements/1.1/"" xmlns:atom=""http://www.w3.org/2005/Atom"">")
             fileStr.WriteLine("<channel>")
@@ -143,7 +128,7 @@ Public Class Form1
         Application.DoEvents()
 
         Dim myfilename As String
-        myfilename = Application.StartupPath + "\ProxyRSSFeed.xml".Trim
+        myfilename = Application.StartupPath + "\ProxyRSSFeed.xml"
         ' An old saved feed is deleted so Timer1_Tick cannot take it for a fresh save. When none
         ' exists, a one-line file with no "<rss" in it is created, which the tick check also
         ' rejects.
@@ -234,14 +219,8 @@ ErrorHandle:
     Private Sub tmrExitApp_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrExitApp.Tick
 
         Try
-            Dim _NoPrompt As Object = 0
-            Dim _NoError As Object = ""
-
-            Dim vaPath As Object = _NoError
-            vaPath = WebBrowser1.Document
-
             Dim myfilenamePath As String
-            myfilenamePath = Application.StartupPath + "\ProxyRSSFeed.xml".Trim
+            myfilenamePath = Application.StartupPath + "\ProxyRSSFeed.xml"
             Dim myfile As System.IO.FileInfo = New System.IO.FileInfo(myfilenamePath)
 
             Dim fileStr As System.IO.StreamWriter
