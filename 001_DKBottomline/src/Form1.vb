@@ -338,13 +338,13 @@ processit:
         lblBottomline.Text = "Loading RSS Feed . . ."
         myXTries = 0
         xmlDoc.Load(LastRSSFeed)                 'Invoke XML To Open The XML File
-        Dim instanceIDNdList As XmlNodeList
+        Dim instanceTitleNdList As XmlNodeList
         Dim instanceLinkNdList As XmlNodeList
 ' An error numbered 5 runs ProxyFeed and jumps back here to parse whatever xmlDoc then holds.
 Rerun:
-        instanceIDNdList = xmlDoc.SelectNodes("/rss/channel/item/title")   'Find ID Node In Xml
+        instanceTitleNdList = xmlDoc.SelectNodes("/rss/channel/item/title")   'Find the title nodes in the XML
         Dim sNode As XmlNode
-        For Each sNode In instanceIDNdList
+        For Each sNode In instanceTitleNdList
             ' Each title is followed by "*" so that Split can cut them apart. A "*" inside a title
             ' splits it into extra labels and shifts every later link by one.
             myTitles = myTitles & sNode.InnerText & "  *  "
